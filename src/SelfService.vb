@@ -58,10 +58,9 @@ Module SelfService
             On Error Resume Next
         End If
 
-        Dim ret As Boolean = False
         range = range.Trim.ToLower
 
-        If range.ToLower = "all" Then Return True
+        If range = "all" Then Return True
         ' IsNumeric accepts decimals such as "2.5", so dots are rejected before any CInt call.
         If range.Contains(".") Then Return False
 
